@@ -111,10 +111,11 @@ Public Class ISpeechRecoGrammar
 
     ' A committed phrase of an active rule in its own spelling, else under dictation the line itself.
     Friend Function Hear(ByVal line As String) As String
+        Dim spoken As String = line.Trim()
         For Each rule In Rules.All
             If rule.Active Then
                 For Each phrase In rule.Committed
-                    If String.Equals(phrase, line.Trim(), StringComparison.OrdinalIgnoreCase) Then Return phrase
+                    If String.Equals(phrase, spoken, StringComparison.OrdinalIgnoreCase) Then Return phrase
                 Next
             End If
         Next
