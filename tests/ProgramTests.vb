@@ -4,12 +4,13 @@ Public Class ProgramTests
     Implements IDisposable
     Private ReadOnly started As New List(Of Process)
 
-    Private Function Start(ByVal exe As String) As Process
+    Private Function Start(ByVal exe As String, Optional ByVal zone As String = Nothing) As Process
         Dim bin As New IO.DirectoryInfo(AppContext.BaseDirectory)
         Dim root As String = bin.Parent.Parent.Parent.Parent.FullName
         Dim part As String = IO.Directory.GetDirectories(root, "00?_" & exe).Single()
         Dim info As New ProcessStartInfo("mono", IO.Path.Combine(part, "src", "bin", bin.Parent.Name, "net48", exe & ".exe")) With {
             .RedirectStandardInput = True, .RedirectStandardOutput = True}
+        If zone IsNot Nothing Then info.Environment("TZ") = zone
         started.Add(Process.Start(info))
         Return started.Last()
     End Function
@@ -109,14 +110,18 @@ Public Class ProgramTests
                "do you like milk?", "yes ,do you?", "yes", "cool", "no", "maybe")
     End Sub
 
+    ' Run in a zone where it is 3 in the morning and in one where it is 3 in the afternoon.
     <Fact>
-    Public Sub SpeaktimeSaysTheTime()
-        Dim before As Date = Now
-        Dim speaktime = Start("speaktime")
-        Dim time As String = NextLine(speaktime)
-        Dim spoken As String = NextLine(speaktime)
-        speaktime.WaitForExit()
-        Assert.Contains(time, {before.Hour & "-" & before.Minute, Now.Hour & "-" & Now.Minute})
-        Assert.Equal("its now-" & time & " AM", spoken)
+    Public Sub SpeaktimeSaysTheTimeOnTheTwelveHourClock()
+        For Each heardHour In {3, 15}
+            Dim offset As Integer = (heardHour - Date.UtcNow.Hour + 33) Mod 24 - 9
+            Dim before As Date = Date.UtcNow.AddHours(offset)
+            Dim speaktime = Start("speaktime", "Etc/GMT" & If(offset > 0, "-", "+") & Math.Abs(offset))
+            Dim time As String = NextLine(speaktime)
+            Dim spoken As String = NextLine(speaktime)
+            speaktime.WaitForExit()
+            Assert.Contains(time, {before.ToString("h-m"), Date.UtcNow.AddHours(offset).ToString("h-m")})
+            Assert.Equal("its now-" & time & If(heardHour < 12, " AM", " PM"), spoken)
+        Next
     End Sub
 End Class

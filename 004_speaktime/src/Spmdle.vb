@@ -20,6 +20,7 @@ Public Module Spmdle
 
 
     Public Sub SPRec_BG()
+        grammer.Rules.Commit()
         grammer.CmdSetRuleState("MenuCommand", SpeechRuleState.SGDSActive)
 
     End Sub
