@@ -66,19 +66,9 @@ Public Module Spmdle
         ElseIf stage = 1 And (rText = "add" Or rText = "subtract" Or rText = "multiple" Or rText = "divide") Then
             'store operation
             If rText = "add" Then operation = 1
-            stage = 2
-
-
             If rText = "subtract" Then operation = 2
-            stage = 2
-
-
             If rText = "multiple" Then operation = 3
-            stage = 2
-
-
             If rText = "divide" Then operation = 4
-            stage = 2
 
 
             SP.Speak("Please say the second number")
@@ -88,10 +78,10 @@ Public Module Spmdle
             secondNum = Val(rText)
             ' Operation codes 1 to 4 follow the order add, subtract, multiple, divide set at stage
             ' 1.
-            If operation = 1 Then tot = Val(firstNum + secondNum)
-            If operation = 2 Then tot = Val(firstNum - secondNum)
-            If operation = 3 Then tot = Val(firstNum * secondNum)
-            If operation = 4 Then tot = Val(firstNum / secondNum)
+            If operation = 1 Then tot = firstNum + secondNum
+            If operation = 2 Then tot = firstNum - secondNum
+            If operation = 3 Then tot = firstNum * secondNum
+            If operation = 4 Then tot = firstNum / secondNum
             ' Example: 7, divide, 2 speaks "the total is - 3.5".
             SP.Speak("the total is - " & tot)
             ' Resets to stage 0 so the next utterance starts a new calculation.
