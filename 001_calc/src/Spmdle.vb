@@ -26,8 +26,8 @@ Public Module Spmdle
     'start the Speech Recogision
     Public Sub SPRec_BG()
         'begine the SpRec
-        grammer.Rules.Commit()
         ' Commit the added words before activating the rule so they can be recognised.
+        grammer.Rules.Commit()
         grammer.CmdSetRuleState("MenuCommand", SpeechLib.SpeechRuleState.SGDSActive)
     End Sub
 
