@@ -74,7 +74,7 @@ Public Module Spmdle
 
         If (FoundResult = "hey") Or (FoundResult = "hello") Or (FoundResult = "hi") Then
             ' Async returns at once; the other replies block this handler until spoken.
-            SP.Speak(Result.PhraseInfo.GetText + ", How Are You?", SpeechVoiceSpeakFlags.SVSFlagsAsync)
+            SP.Speak(FoundResult + ", How Are You?", SpeechVoiceSpeakFlags.SVSFlagsAsync)
 
 
         ElseIf (FoundResult = "im fine") Then
