@@ -1,4 +1,3 @@
-Imports SpeechLib
 Imports System.Windows.Forms
 Module mainmdle
 
